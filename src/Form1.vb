@@ -85,6 +85,7 @@ Public Class Form1
         Next
         g1.DrawLine(Pens.Black, 0, 100, 300, 100)
         g1.DrawLine(Pens.Black, 0, 0, 0, 200)
+        g1.Dispose()
 
     End Sub
 
