@@ -12,7 +12,6 @@ Public Class Form1
 
         '定常状態の資本ストック
         kss = ((1 / beta - 1) / alpha) ^ (1 / (alpha - 1))
-        kss = kss
         ' 刻みの幅
         dK = 2 * kss / 100
 
