@@ -2,7 +2,7 @@ Public Class Form1
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim kGrid(0 To 100), cFunc(0 To 100), cNew(0 To 100) As Single '資本の格子点と消費関数
-        Dim alpha, beta, kss, dK, kNext, pos, lo, hi, cInterp, cVal, mpk, dist As Single
+        Dim alpha, beta, kss, dK, kNext, pos, lo, hi, cInterp, mpk, dist As Single
         Dim j, t As Single
 
         '--- 割引因子
@@ -60,8 +60,7 @@ Public Class Form1
             pos = kPath(t) / dK
             lo = Int(pos)
             hi = lo + 1
-            cVal = cFunc(lo) + (pos - lo) * (cFunc(hi) - cFunc(lo))
-            cPath(t) = cVal '1人あたり消費
+            cPath(t) = cFunc(lo) + (pos - lo) * (cFunc(hi) - cFunc(lo)) '1人あたり消費
             kPath(t + 1) = kPath(t) + kPath(t) ^ alpha - cPath(t) '資本ストック（累積量）
         Next
 
