@@ -64,21 +64,21 @@ Public Class Form1
             kPath(t + 1) = kPath(t) + kPath(t) ^ alpha - cPath(t) '資本ストック（累積量）
         Next
 
-        Dim P1, P2, x1, x2, y1, y2 As Single
+        Dim cMin, cMax, x1, x2, y1, y2 As Single
 
-        P1 = cPath(0)
-        P2 = cPath(0)
+        cMin = cPath(0)
+        cMax = cPath(0)
         For t = 1 To 99
-            If (cPath(t) < P1) Then P1 = cPath(t) 'P1に消費の最小値
-            If (cPath(t) > P2) Then P2 = cPath(t)
+            If (cPath(t) < cMin) Then cMin = cPath(t) '消費の最小値
+            If (cPath(t) > cMax) Then cMax = cPath(t)
         Next
         Dim g1 As Graphics = PictureBox1.CreateGraphics()
         For t = 0 To 98
             x1 = 3 * t
             x2 = 3 * (t + 1)
             ' Minimum consumption maps to y=100 and maximum to y=0.
-            y1 = 100 - 100 * (cPath(t) - P1) / (P2 - P1)
-            y2 = 100 - 100 * (cPath(t + 1) - P1) / (P2 - P1)
+            y1 = 100 - 100 * (cPath(t) - cMin) / (cMax - cMin)
+            y2 = 100 - 100 * (cPath(t + 1) - cMin) / (cMax - cMin)
             g1.DrawLine(Pens.Red, x1, y1, x2, y2)
         Next
         g1.DrawLine(Pens.Black, 0, 100, 300, 100)
